@@ -12,9 +12,9 @@ Partial Class LoginWindow2
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "-ua6JF`_j*", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "-ua6JF`_j*", args)
     End Sub
 
     Private Sub Win_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
@@ -22,9 +22,9 @@ Partial Class LoginWindow2
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "j)T3]F`_i=", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "j)T3]F`_i=", args)
     End Sub
 
     Private Sub Win_Closed(sender As Object, e As EventArgs) Handles Me.Closed
@@ -32,9 +32,9 @@ Partial Class LoginWindow2
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "7WNQjF`_i=", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "7WNQjF`_i=", args)
     End Sub
 
     Private Sub ConfirmButton_Click(sender As Object, e As RoutedEventArgs) Handles ConfirmButton.Click
@@ -42,9 +42,9 @@ Partial Class LoginWindow2
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "DfTo>F`_i<", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "DfTo>F`_i<", args)
     End Sub
 
     Private Sub PasswordBox_KeyUp(sender As Object, e As KeyEventArgs) Handles Me.KeyUp, PasswordInput.KeyUp
@@ -52,13 +52,13 @@ Partial Class LoginWindow2
     End Sub
 
     Private Sub Check_Key_Status()
-        If FeatureFlags.chb(20) <> 0 Then
+        If FeatureFlags.yazuyarigoster_F(20) <> 0 Then
             PasswordLabel.Visibility = Visibility.Visible
         Else
             PasswordLabel.Visibility = Visibility.Hidden
         End If
 
-        If FeatureFlags.chb(144) <> 0 Then
+        If FeatureFlags.yazuyarigoster_F(144) <> 0 Then
             HintLabel.Visibility = Visibility.Hidden
         Else
             HintLabel.Visibility = Visibility.Visible
@@ -66,7 +66,7 @@ Partial Class LoginWindow2
     End Sub
 
     Private Sub Win_locationchanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
-        AppState.bsd()
+        AppState.pencereyiortala()
     End Sub
 
     Private Sub CancelButton_Click() Handles CancelButton.Click

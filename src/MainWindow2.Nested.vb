@@ -63,7 +63,7 @@ Partial Public Class MainWindow2
     Public Structure ClientSlot
         Public Command As ActionKind
         Public Index As Integer
-        Friend Items() As AppState.ListItem
+        Friend Items() As Push2Run.MyTable1Class
     End Structure
 
     Public Delegate Sub WindowStateHandler(value As WindowState)

@@ -5,7 +5,6 @@ Imports System.Windows
 Imports System.Windows.Controls
 Imports WebSocket4Net
 
-<Microsoft.VisualBasic.CompilerServices.DesignerGenerated>
 Partial Public NotInheritable Class MainWindow2
     Inherits System.Windows.Window
 
@@ -112,62 +111,19 @@ Partial Public NotInheritable Class MainWindow2
     Private _isMqttDone As Boolean
     Private _mqttOptionsBuilder As New MQTTnet.Client.Options.MqttClientOptionsBuilder
 
-    Private _rootWindow As MainWindow2
-    Private _layoutGrid As Grid
-    Private _mainRow As RowDefinition
     Private _rowBottom As RowDefinition
-    Private _mainMenu As Menu
-    Private _fileMenu As MenuItem
-    Private _connectMenuItem As MenuItem
     Private _fileSeparatorA As Separator
-    Private _helpMenuItem As MenuItem
-    Private _aboutMenuItem As MenuItem
-    Private _helpSeparator As Separator
-    Private _publishMenuItem As MenuItem
-    Private _optionsMenuItem As MenuItem
     Private _logMenuItem As MenuItem
-    Private _clearLogMenuItem As MenuItem
-    Private _deleteMenuItem As MenuItem
-    Private _disconnectMenuItem As MenuItem
-    Private _thirdSeparator As Separator
-    Private _subscribeMenuItem As MenuItem
-    Private _fourthSeparator As Separator
-    Private _helpMenuItem2 As MenuItem
-    Private _aboutMenuItem2 As MenuItem
     Private _optionsMenuItem2 As MenuItem
     Private _renameServerMenuItem As MenuItem
     Private _disconnectMenuItem2 As MenuItem
-    Private _fifthSeparator As Separator
-    Private _menuItem01 As MenuItem
-    Private _separator02 As Separator
-    Private _menuItem03 As MenuItem
-    Private _separator04 As Separator
-    Private _menuItem05 As MenuItem
-    Private _separator06 As Separator
-    Private _menuItem07 As MenuItem
-    Private _menuItem08 As MenuItem
-    Private _menuItem09 As MenuItem
-    Private _menuItem10 As MenuItem
-    Private _menuItem11 As MenuItem
     Private _cleanSessionMenuItem As MenuItem
     Private _keepAliveMenuItem As MenuItem
-    Private _menuItem14 As MenuItem
-    Private _menuItem15 As MenuItem
     Private _certificateMenuItem As MenuItem
-    Private _separator17 As Separator
-    Private _menuItem18 As MenuItem
-    Private _menuItem19 As MenuItem
-    Private _separator20 As Separator
-    Private _menuItem21 As MenuItem
-    Private _menuItem22 As MenuItem
     Private _emailMenuItem As MenuItem
-    Private _itemList As ListView
     Private _historyMenuItem As MenuItem
     Private _clearHistoryMenuItem As MenuItem
     Private _copyMenuItem As MenuItem
-    Private _menuItem28 As MenuItem
-    Private _separator29 As Separator
-    Private _menuItem30 As MenuItem
     Private _findMenuItem As MenuItem
     Private _filterMenuItem As MenuItem
     Private _backgroundRectangle As System.Windows.Shapes.Rectangle
@@ -180,11 +136,11 @@ Partial Public NotInheritable Class MainWindow2
         InitializeComponent()
 
         'INITIAL BOSS STARTUP
-        If AppConfig.BrokerSettings.ApplicationVersion = "1.0.0.0" Then 'REQUIRED FOR INITIAL INSTALL, BECAUSE WHEN THE VERSION IS NOT 1.0.0.0, THIS PROBLEM NO LONGER OCCURS PER:  https://social.msdn.microsoft.com/Forums/vstudio/en-US/d2f5c038-fa52-4d30-b5bc-a8b73f908499/clickonce-issue-after-applicationupgrade
+        If My.Settings.ApplicationVersion = "1.0.0.0" Then 'REQUIRED FOR INITIAL INSTALL, BECAUSE WHEN THE VERSION IS NOT 1.0.0.0, THIS PROBLEM NO LONGER OCCURS PER:  https://social.msdn.microsoft.com/Forums/vstudio/en-US/d2f5c038-fa52-4d30-b5bc-a8b73f908499/clickonce-issue-after-applicationupgrade
             ' Upgrade brings values forward from an earlier installed version's settings, and Save
             ' persists them. Without the Save, the upgraded values would be lost on exit.
-            AppConfig.BrokerSettings.Upgrade()
-            AppConfig.BrokerSettings.Save()
+            My.Settings.Upgrade()
+            My.Settings.Save()
         End If
 
         Try
@@ -209,11 +165,11 @@ Partial Public NotInheritable Class MainWindow2
 
             ConfigFiles.cfu()
 
-            AppState.bnn = AppConfig.BrokerSettings.MyUniqueID
+            AppState.bnn = My.Settings.MyUniqueID
 
             ' Command() returns the arguments without the executable name, so an empty value means
             ' no arguments were given.
-            Dim commandLine As String = Command().Trim
+            Dim commandLine As String = Interaction.Command().Trim
             Dim arguments As String() = Environment.GetCommandLineArgs()
 
             ' These are the defaults. The bpx branch or the switches may replace them, then the
@@ -225,11 +181,11 @@ Partial Public NotInheritable Class MainWindow2
             'ALLOW OVERRIDING OF RUN AS ADMINISTRATOR SETTING
             If AppState.bpx = True Then
                 ' The flag is saved right away, so this message appears on only one start.
-                If AppConfig.BrokerSettings.SandboxMessageHasBeenShown = False Then
+                If My.Settings.SandboxMessageHasBeenShown = False Then
                     AppState.buw(AppState.bmz, "RUNNING AS ADMINISTRATOR IN WINDOWS SANDBOX IS DISABLED BY DEFAULT.", "PUSH2RUN", MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None)
 
-                    AppConfig.BrokerSettings.SandboxMessageHasBeenShown = True
-                    AppConfig.BrokerSettings.Save()
+                    My.Settings.SandboxMessageHasBeenShown = True
+                    My.Settings.Save()
                 End If
 
                 ' On this path the command-line switches are never examined.
@@ -283,7 +239,7 @@ Partial Public NotInheritable Class MainWindow2
 
             ' This can only raise _isStartWithWindows to True, never lower it. It applies after
             ' the switches and the flag file.
-            If _isRunAsService = True AndAlso AppConfig.BrokerSettings.StartBossAsAdministratorByDefault = True Then
+            If _isRunAsService = True AndAlso My.Settings.StartBossAsAdministratorByDefault = True Then
                 _isStartWithWindows = True
             End If
 
@@ -327,7 +283,7 @@ Partial Public NotInheritable Class MainWindow2
                                 ' This fills the value from the setting only when it is still
                                 ' False, so a True set by -nosb, -adminNoSb or the flag file is
                                 ' kept.
-                                _isRunAsAdmin = AppConfig.BrokerSettings.ShowPush2RunAtStartup
+                                _isRunAsAdmin = My.Settings.ShowPush2RunAtStartup
                             End If
 
                         Else
@@ -360,16 +316,16 @@ Partial Public NotInheritable Class MainWindow2
                     _commandTarget = commandLine.Trim
                 End If
 
-                'IF PUSH2RUN IS ALREADY "RUNNING" THEN RUN dkl() & END THIS FORM!!!
+                'IF PUSH2RUN IS ALREADY "RUNNING" THEN RUN ForwardStringMessage() & END THIS FORM!!!
                 Dim instanceCount As Integer = Process.GetProcessesByName(System.Windows.Application.ResourceAssembly.GetName.Name).Length
 
                 If instanceCount > 1 Then
-                    ' dkl receives either the fixed text or the trimmed command line, and then
+                    ' ForwardStringMessage receives either the fixed text or the trimmed command line, and then
                     ' this copy shuts down.
                     If commandLine = String.Empty Then
-                        dkl("push2run is already running")
+                        ForwardStringMessage("push2run is already running")
                     Else
-                        dkl(commandLine)
+                        ForwardStringMessage(commandLine)
                     End If
                     ShutdownApp()
                     Return
@@ -456,14 +412,14 @@ Partial Public NotInheritable Class MainWindow2
 
     Private Sub SetupPushbullet()
         Try
-            If AppConfig.BrokerSettings.UsePushbullet = True Then
+            If My.Settings.UsePushbullet = True Then
 
                 ' In VB, a string compared with > String.Empty is True for any non-empty value,
                 ' and Nothing compares as empty. So this test means the decoded key is neither
                 ' Nothing nor "".
-                If Integrations.PasswordCodec.cfm(AppConfig.BrokerSettings.PushBulletAPI) > String.Empty Then
+                If Integrations.PasswordCodec.cfm(My.Settings.PushBulletAPI) > String.Empty Then
 
-                    If AppConfig.BrokerSettings.PushBulletTitleFilter > String.Empty Then
+                    If My.Settings.PushBulletTitleFilter > String.Empty Then
 
                         dgl()
                     End If
@@ -479,7 +435,7 @@ Partial Public NotInheritable Class MainWindow2
 
                 ' The key and filter are checked again here because dhd may have just changed
                 ' them. The 3000 ms timer starts only when both are now set.
-                If Integrations.PasswordCodec.cfm(AppConfig.BrokerSettings.PushBulletAPI) > String.Empty AndAlso AppConfig.BrokerSettings.PushBulletTitleFilter > String.Empty Then
+                If Integrations.PasswordCodec.cfm(My.Settings.PushBulletAPI) > String.Empty AndAlso My.Settings.PushBulletTitleFilter > String.Empty Then
 
                     With _keepAliveTimer
                         'CHECK IF NEW PUSHES REQUIRE OPENING EVERY X SECONDS
@@ -501,7 +457,7 @@ Partial Public NotInheritable Class MainWindow2
     Private Sub SetupPushover()
         Try
 
-            If AppConfig.BrokerSettings.UsePushover = True Then
+            If My.Settings.UsePushover = True Then
 
                 If AppState.brb() = True Then
 

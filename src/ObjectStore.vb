@@ -135,7 +135,7 @@ Public NotInheritable Class ObjectStore(Of T As Class)
     If iStorage Is Nothing Then
       reader = New StreamWriter(filename)
     Else
-      reader = New StreamWriter(New IsolatedStorageFileStream(filename, FileMode.OpenOrCreate, iStorage))
+      reader = New StreamWriter(New IsolatedStorageFileStream(filename, FileMode.Create, iStorage))
     End If
     Return reader
   End Function

@@ -19,9 +19,9 @@ Partial Class PasswordChangeWindow
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "P]:bbF`_iY", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "P]:bbF`_iY", args)
     End Sub
 
     Private Sub Win_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
@@ -29,9 +29,9 @@ Partial Class PasswordChangeWindow
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "i,EaXF`_gE", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "i,EaXF`_gE", args)
     End Sub
 
 #End Region
@@ -47,25 +47,25 @@ Partial Class PasswordChangeWindow
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "eT#YNF`_hn", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "eT#YNF`_hn", args)
     End Sub
 
     Private Sub Check_Key_Status()
         Dim args As Object() = New Object(0) {}
         args(0) = Me
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "*cQ1@F`_ge", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "*cQ1@F`_ge", args)
     End Sub
 
     Private Sub Check_Passwords()
         Dim args As Object() = New Object(0) {}
         args(0) = Me
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "-#dpGF`_gT", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "-#dpGF`_gT", args)
     End Sub
 
     Private Sub SaveButton_Click(sender As Object, e As RoutedEventArgs) Handles SaveButton.Click
@@ -73,9 +73,9 @@ Partial Class PasswordChangeWindow
         args(0) = Me
         args(1) = sender
         args(2) = e
-        Dim engine As ScriptEngine = ResourceLoader.bmm()
-        Dim source As Stream = ResourceLoader.bmk()
-        engine.bbd(source, "jDf6]F`_i!", args)
+        Dim engine As ScriptEngine = ResourceLoader.GetEngine()
+        Dim source As Stream = ResourceLoader.GetStream()
+        engine.Execute(source, "jDf6]F`_i!", args)
     End Sub
 
 #End Region
@@ -83,7 +83,7 @@ Partial Class PasswordChangeWindow
 #Region "Capture Mouse Movement vs Dragging "
 
     Private Sub Win_locationchanged(sender As Object, e As EventArgs) Handles Me.LocationChanged
-        AppState.bsd()
+        AppState.pencereyiortala()
     End Sub
 
 #End Region

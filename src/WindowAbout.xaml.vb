@@ -30,7 +30,7 @@ Public NotInheritable Class AboutWindow
       Dim lHandle = FeatureFlags.GetWindowHandle(Nothing, lTitle)
       Title = lTitle
 
-      AppState.SetAlwaysOnTop(lHandle, AppConfig.BrokerSettings.AlwaysOnTop)
+      AppState.SetAlwaysOnTop(lHandle, My.Settings.AlwaysOnTop)
 
       Dim lNewLog = AppState.ReleaseNotes
 

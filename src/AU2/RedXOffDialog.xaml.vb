@@ -2,7 +2,7 @@ Imports Views
 Imports System.Windows
 Imports System.Windows.Controls
 
-Namespace Global.AU2
+Namespace AU2
 Partial Public NotInheritable Class RedXOffDialog
     Inherits Window
 

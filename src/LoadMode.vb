@@ -1,0 +1,7 @@
+''' <summary>
+''' The file format ObjectStore reads and writes.
+''' </summary>
+Public Enum LoadMode
+    Binary
+    Xml
+End Enum
