@@ -81,7 +81,9 @@ Partial Public NotInheritable Class MainWindow2
     Private Sub LoadCommandList(filter As String)
         Dim selected = TryCast(ItemList.SelectedItem, Push2Run.MyTable1Class)
         If selected IsNot Nothing Then AppState.SelectedCardId = selected.ID
-        ItemList.ItemsSource = AppState.LoadCards().OrderBy(Function(card) card.SortOrder).Where(Function(card) filter = String.Empty OrElse InStr(card.Description, filter, CompareMethod.Text) > 0 OrElse InStr(card.ListenFor, filter, CompareMethod.Text) > 0).ToList()
+        ItemList.ItemsSource = AppState.LoadCards().OrderBy(Function(card) card.SortOrder).Where(
+            Function(card) filter = String.Empty OrElse InStr(card.Description, filter, CompareMethod.Text) > 0 OrElse
+                           InStr(card.ListenFor, filter, CompareMethod.Text) > 0).ToList()
     End Sub
 
     Private Sub RecordUndoStep(kind As ActionKind)
@@ -164,7 +166,6 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub RunStartup()
-        _mqttOptionsBuilder = New MQTTnet.Client.Options.MqttClientOptionsBuilder
         AppState.btq("MQTT: started")
         AppState.bpg = True
     End Sub
