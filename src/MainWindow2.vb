@@ -343,6 +343,7 @@ Partial Public NotInheritable Class MainWindow2
 
             If ex.Message <> "Invalid online version Attribute" Then
                 MsgBox("FATAL ERROR!  push2run will close." & vbNewLine & buildText & vbNewLine & vbNewLine & ex.ToString)
+                ShutdownApp()
             End If
 
         End Try
