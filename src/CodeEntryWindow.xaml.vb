@@ -22,13 +22,13 @@ Public NotInheritable Class CodeEntryWindow
     End Sub
 
     Private Sub yazuyarigoster()
-        If FeatureFlags.yazuyarigoster_F(20) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.CapsLock) <> 0 Then
             MessageLabel.Visibility = Windows.Visibility.Visible
         Else
             MessageLabel.Visibility = Windows.Visibility.Hidden
         End If
 
-        If FeatureFlags.yazuyarigoster_F(144) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.NumLock) <> 0 Then
             HintLabel.Visibility = Windows.Visibility.Hidden
         Else
             HintLabel.Visibility = Windows.Visibility.Visible

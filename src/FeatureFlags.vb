@@ -2,15 +2,11 @@ Friend Module FeatureFlags
 
     Private _capsLockShown As Boolean
 
-    Private Declare Function GetKeyState Lib "user32" (virtualKey As Integer) As Short
-    Private Declare Unicode Function FindWindow Lib "user32" Alias "FindWindowW" (className As String, windowName As String) As IntPtr
-
     ''' <summary>
-    ''' The state of a virtual key (20 Caps Lock, 144 Num Lock): nonzero when down or toggled on.
+    ''' The state of a virtual key: nonzero when down or toggled on.
     ''' </summary>
-    Friend Function yazuyarigoster_F(virtualKey As Integer) As Short
-        Return GetKeyState(virtualKey)
-    End Function
+    Friend Declare Function GetKeyState Lib "user32" (virtualKey As Integer) As Short
+    Private Declare Unicode Function FindWindow Lib "user32" Alias "FindWindowW" (className As String, windowName As String) As IntPtr
 
     ''' <summary>
     ''' The handle of the top-level window with this class and title (Nothing matches any).
@@ -23,7 +19,7 @@ Friend Module FeatureFlags
     ''' Tells the user once, in a message box, when Caps Lock is on.
     ''' </summary>
     Friend Sub yazuyarigoster()
-        If _capsLockShown OrElse yazuyarigoster_F(20) = 0 Then Return
+        If _capsLockShown OrElse GetKeyState(Forms.Keys.CapsLock) = 0 Then Return
         _capsLockShown = True
         MessageBox.Show("Caps Lock is on.", String.Empty, MessageBoxButton.OK, MessageBoxImage.Information)
     End Sub

@@ -12,13 +12,13 @@ Public NotInheritable Class LoginWindow
     ''' ErrorLabel.
     ''' </summary>
     Private Sub yazuyarigoster()
-        If FeatureFlags.yazuyarigoster_F(20) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.CapsLock) <> 0 Then
             StatusLabel.Visibility = Visibility.Visible
         Else
             StatusLabel.Visibility = Visibility.Hidden
         End If
 
-        If FeatureFlags.yazuyarigoster_F(144) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.NumLock) <> 0 Then
             ErrorLabel.Visibility = Windows.Visibility.Hidden
         Else
             ErrorLabel.Visibility = Windows.Visibility.Visible

@@ -52,13 +52,13 @@ Partial Class LoginWindow2
     End Sub
 
     Private Sub Check_Key_Status()
-        If FeatureFlags.yazuyarigoster_F(20) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.CapsLock) <> 0 Then
             PasswordLabel.Visibility = Visibility.Visible
         Else
             PasswordLabel.Visibility = Visibility.Hidden
         End If
 
-        If FeatureFlags.yazuyarigoster_F(144) <> 0 Then
+        If FeatureFlags.GetKeyState(Forms.Keys.NumLock) <> 0 Then
             HintLabel.Visibility = Visibility.Hidden
         Else
             HintLabel.Visibility = Visibility.Visible
