@@ -5,20 +5,20 @@ Friend Module AppState
 
 #Region "State"
 
-    Friend bmz As Window 'THE MAIN WINDOW, OWNER OF MESSAGE BOXES
-    Friend bmw As String 'DATA FOLDER
-    Friend bmx As String 'SOUNDS FOLDER
-    Friend bnn As String 'UNIQUE ID
-    Friend bpw As Boolean 'RUNS ELEVATED
-    Friend bpx As Boolean 'RUNS IN WINDOWS SANDBOX
-    Friend bpt As Boolean 'USER ACCOUNT CONTROL IS ON
-    Friend bpu As Boolean 'STARTS WITH WINDOWS
-    Friend bpg As Boolean
+    Friend MainWindow As Window 'OWNER OF MESSAGE BOXES
+    Friend DataFolder As String
+    Friend SoundsFolder As String
+    Friend UniqueId As String
+    Friend IsElevated As Boolean
+    Friend IsInSandbox As Boolean
+    Friend IsUacEnabled As Boolean
+    Friend StartsWithWindows As Boolean
+    Friend IsStartupDone As Boolean
     Friend giris As Boolean
     Friend kullanıcı As String = String.Empty
     Friend IsDragging As Boolean
     Friend IsUpdating As Boolean
-    Friend bnm As gl
+    Friend SelectedPushService As PushService
     Friend CurrentActionMode As ActionMode = ActionMode.None
     ''' <summary>
     ''' The card selected in the main window's list before its last reload.
@@ -26,7 +26,7 @@ Friend Module AppState
     Friend SelectedCardId As Integer = -1
     Private _pushoverHandler As Action(Of String)
 
-    Friend Enum gl
+    Friend Enum PushService
         Pushbullet
         Pushover
     End Enum
@@ -49,22 +49,22 @@ Friend Module AppState
 
 #Region "Start-up checks"
 
-    Friend Sub bsy()
-        bpw = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
+    Friend Sub CheckElevated()
+        IsElevated = New Security.Principal.WindowsPrincipal(Security.Principal.WindowsIdentity.GetCurrent()).IsInRole(Security.Principal.WindowsBuiltInRole.Administrator)
     End Sub
 
-    Friend Sub bsz()
-        bpx = String.Equals(Environment.UserName, "WDAGUtilityAccount", StringComparison.OrdinalIgnoreCase)
+    Friend Sub CheckSandbox()
+        IsInSandbox = String.Equals(Environment.UserName, "WDAGUtilityAccount", StringComparison.OrdinalIgnoreCase)
     End Sub
 
-    Friend Sub btb()
-        bpt = CInt(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\System", "EnableLUA", 0)) <> 0
+    Friend Sub CheckUac()
+        IsUacEnabled = CInt(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\System", "EnableLUA", 0)) <> 0
     End Sub
 
-    Friend Sub btc()
+    Friend Sub CheckStartsWithWindows()
         Dim programFile As String = Process.GetCurrentProcess().MainModule.FileName
         Using run = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
-            bpu = run IsNot Nothing AndAlso run.GetValueNames().Any(Function(name) InStr(CStr(run.GetValue(name)), programFile, CompareMethod.Text) > 0)
+            StartsWithWindows = run IsNot Nothing AndAlso run.GetValueNames().Any(Function(name) InStr(CStr(run.GetValue(name)), programFile, CompareMethod.Text) > 0)
         End Using
     End Sub
 
@@ -72,18 +72,18 @@ Friend Module AppState
 
 #Region "Windows"
 
-    Friend Function buw(owner As Window, text As String, caption As String, buttons As MessageBoxButton, image As MessageBoxImage, defaultResult As MessageBoxResult, options As MessageBoxOptions) As MessageBoxResult
+    Friend Function ShowMessage(owner As Window, text As String, caption As String, buttons As MessageBoxButton, image As MessageBoxImage, defaultResult As MessageBoxResult, options As MessageBoxOptions) As MessageBoxResult
         Return MessageBox.Show(owner, text, caption, buttons, image, defaultResult, options)
     End Function
 
-    Friend Sub btq(text As String)
+    Friend Sub WriteLog(text As String)
         MyServices.GetLog().WriteEntry(text)
     End Sub
 
     ''' <summary>
     ''' Lets the dispatcher run the work it has pending, once.
     ''' </summary>
-    Friend Sub bsj()
+    Friend Sub DoEvents()
         Dim frame As New System.Windows.Threading.DispatcherFrame()
         System.Windows.Threading.Dispatcher.CurrentDispatcher.BeginInvoke(System.Windows.Threading.DispatcherPriority.Background, New Action(Sub() frame.Continue = False))
         System.Windows.Threading.Dispatcher.PushFrame(frame)
@@ -106,7 +106,7 @@ Friend Module AppState
     ''' <summary>
     ''' When refresh, the main window's status bar shows today's date and how many cards are listed.
     ''' </summary>
-    Friend Sub bsf(window As Window, refresh As Boolean)
+    Friend Sub RefreshStatusBar(window As Window, refresh As Boolean)
         If Not refresh Then Return
         Dim main = DirectCast(window, MainWindow2)
         main.InfoLabel.Content = Today.ToLongDateString()
@@ -158,7 +158,7 @@ Friend Module AppState
     ''' </summary>
     Friend ReadOnly Property SecondRepositoryUrl As String
         Get
-            Return New Uri(bmw).AbsoluteUri
+            Return New Uri(DataFolder).AbsoluteUri
         End Get
     End Property
 
@@ -168,7 +168,7 @@ Friend Module AppState
 
     Friend ReadOnly Property CardFile As String
         Get
-            Return IO.Path.Combine(bmw, "Cards.xml")
+            Return IO.Path.Combine(DataFolder, "Cards.xml")
         End Get
     End Property
 
@@ -206,7 +206,7 @@ Friend Module AppState
     ''' list was reloaded.
     ''' </summary>
     Friend Sub RefreshSelection(index As Integer)
-        Dim list As ListView = DirectCast(bmz, MainWindow2).ItemList
+        Dim list As ListView = DirectCast(MainWindow, MainWindow2).ItemList
         If index = -1 Then
             index = list.Items.Cast(Of Push2Run.MyTable1Class)().ToList().FindIndex(Function(card) card.ID = SelectedCardId)
         End If
@@ -226,26 +226,26 @@ Friend Module AppState
 
 #Region "Pushover"
 
-    Friend Function brb() As Boolean
+    Friend Function HasPushoverAppKey() As Boolean
         Return Integrations.PasswordCodec.cfm(My.Settings.PushoverAppKey) <> String.Empty
     End Function
 
-    Friend Function brd() As Boolean
+    Friend Function HasPushoverUserKey() As Boolean
         Return Integrations.PasswordCodec.cfm(My.Settings.PushoverUserKey) <> String.Empty
     End Function
 
     ''' <summary>
     ''' Keeps the handler that incoming Pushover messages go to.
     ''' </summary>
-    Friend Sub brk(handler As Action(Of String))
+    Friend Sub SetPushoverHandler(handler As Action(Of String))
         _pushoverHandler = handler
     End Sub
 
     ''' <summary>
     ''' Writes to the log that Pushover is ready for this device.
     ''' </summary>
-    Friend Sub brj()
-        btq("Pushover: ready for device " & bnn)
+    Friend Sub ReportPushoverReady()
+        WriteLog("Pushover: ready for device " & UniqueId)
     End Sub
 
 #End Region

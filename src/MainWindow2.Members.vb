@@ -14,7 +14,7 @@ Partial Public NotInheritable Class MainWindow2
 #Region "Start"
 
     Private Sub dlm()
-        IO.Directory.CreateDirectory(AppState.bmx)
+        IO.Directory.CreateDirectory(AppState.SoundsFolder)
         IO.Directory.CreateDirectory(_appDataPath)
     End Sub
 
@@ -29,7 +29,7 @@ Partial Public NotInheritable Class MainWindow2
         Me.Left = SystemParameters.WorkArea.Left + (SystemParameters.WorkArea.Width - Me.Width) / 2
         Me.Top = SystemParameters.WorkArea.Top + (SystemParameters.WorkArea.Height - Me.Height) / 2
         LoadCommandList(AppState.CurrentView.FilterText)
-        AppState.bsf(Me, True)
+        AppState.RefreshStatusBar(Me, True)
         ScheduleTimer()
     End Sub
 
@@ -41,7 +41,7 @@ Partial Public NotInheritable Class MainWindow2
     ''' Writes the text to the log and hands it to the copy of the program that is already running.
     ''' </summary>
     Private Sub ForwardStringMessage(text As String)
-        AppState.btq(text)
+        AppState.WriteLog(text)
         Dim thisProcess As Integer = Process.GetCurrentProcess().Id
         For Each other As Process In Process.GetProcessesByName(System.Windows.Application.ResourceAssembly.GetName.Name)
             If other.Id <> thisProcess AndAlso other.MainWindowHandle <> IntPtr.Zero Then
@@ -144,10 +144,10 @@ Partial Public NotInheritable Class MainWindow2
 #Region "Push services"
 
     ''' <summary>
-    ''' Asks for the keys of the page AppState.bnm names and saves them, protected.
+    ''' Asks for the keys of the page AppState.SelectedPushService names and saves them, protected.
     ''' </summary>
     Private Sub dhd()
-        If AppState.bnm = AppState.gl.Pushbullet Then
+        If AppState.SelectedPushService = AppState.PushService.Pushbullet Then
             My.Settings.PushBulletAPI = Integrations.PasswordCodec.Encode(InputBox("Pushbullet API key:", "Pushbullet"))
             My.Settings.PushBulletTitleFilter = InputBox("Pushbullet title filter:", "Pushbullet", My.Settings.PushBulletTitleFilter)
         Else
@@ -158,20 +158,20 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub dgl()
-        AppState.btq("Pushbullet: watching pushes titled " & My.Settings.PushBulletTitleFilter)
+        AppState.WriteLog("Pushbullet: watching pushes titled " & My.Settings.PushBulletTitleFilter)
     End Sub
 
     Private Sub dgn()
-        AppState.btq("Pushover: opening for device " & AppState.bnn)
+        AppState.WriteLog("Pushover: opening for device " & AppState.UniqueId)
     End Sub
 
     Private Sub RunStartup()
-        AppState.btq("MQTT: started")
-        AppState.bpg = True
+        AppState.WriteLog("MQTT: started")
+        AppState.IsStartupDone = True
     End Sub
 
     Private Sub RunShutdown()
-        AppState.btq("MQTT: stopped")
+        AppState.WriteLog("MQTT: stopped")
         _isMqttDone = True
     End Sub
 
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class MainWindow2
     ''' </summary>
     Private Sub RefreshDropboxWatcher()
         If _fileWatcher IsNot Nothing Then _fileWatcher.Dispose()
-        _fileWatcher = New IO.FileSystemWatcher(AppState.bmw, "*.xml") With {.EnableRaisingEvents = True}
+        _fileWatcher = New IO.FileSystemWatcher(AppState.DataFolder, "*.xml") With {.EnableRaisingEvents = True}
     End Sub
 
 #End Region

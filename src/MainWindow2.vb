@@ -144,9 +144,9 @@ Partial Public NotInheritable Class MainWindow2
         End If
 
         Try
-            ' bmz is passed as the first argument to every buw message call below, so it must be
+            ' MainWindow is passed as the first argument to every ShowMessage call below, so it must be
             ' set before any of them.
-            AppState.bmz = System.Windows.Application.Current.MainWindow
+            AppState.MainWindow = System.Windows.Application.Current.MainWindow
 
             ' This places the window far off any screen while startup decides whether the program
             ' keeps running.
@@ -156,8 +156,8 @@ Partial Public NotInheritable Class MainWindow2
             Dim programFolder As String = My.Application.Info.DirectoryPath
 
             ' This is the same folder that _appDataPath extends with \temp.
-            AppState.bmw = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run"
-            AppState.bmx = AppState.bmw & "\Assets\Sounds"
+            AppState.DataFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run"
+            AppState.SoundsFolder = AppState.DataFolder & "\Assets\Sounds"
 
             dlm()
             InitializeModules()
@@ -165,24 +165,24 @@ Partial Public NotInheritable Class MainWindow2
 
             ConfigFiles.cfu()
 
-            AppState.bnn = My.Settings.MyUniqueID
+            AppState.UniqueId = My.Settings.MyUniqueID
 
             ' Command() returns the arguments without the executable name, so an empty value means
             ' no arguments were given.
             Dim commandLine As String = Interaction.Command().Trim
             Dim arguments As String() = Environment.GetCommandLineArgs()
 
-            ' These are the defaults. The bpx branch or the switches may replace them, then the
+            ' These are the defaults. The IsInSandbox branch or the switches may replace them, then the
             ' flag file, then the setting below. The last writer wins.
             _isRunAsService = True
-            _isStartWithWindows = AppState.bpw
+            _isStartWithWindows = AppState.IsElevated
             _isRunAsAdmin = False
 
             'ALLOW OVERRIDING OF RUN AS ADMINISTRATOR SETTING
-            If AppState.bpx = True Then
+            If AppState.IsInSandbox = True Then
                 ' The flag is saved right away, so this message appears on only one start.
                 If My.Settings.SandboxMessageHasBeenShown = False Then
-                    AppState.buw(AppState.bmz, "RUNNING AS ADMINISTRATOR IN WINDOWS SANDBOX IS DISABLED BY DEFAULT.", "PUSH2RUN", MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None)
+                    AppState.ShowMessage(AppState.MainWindow, "RUNNING AS ADMINISTRATOR IN WINDOWS SANDBOX IS DISABLED BY DEFAULT.", "PUSH2RUN", MessageBoxButton.OK, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None)
 
                     My.Settings.SandboxMessageHasBeenShown = True
                     My.Settings.Save()
@@ -225,7 +225,7 @@ Partial Public NotInheritable Class MainWindow2
 
             End If
 
-            ' This flag file overrides both the bpx result and the command-line switches. It is
+            ' This flag file overrides both the IsInSandbox result and the command-line switches. It is
             ' deleted at once so it affects a single launch only. If the delete throws, the outer
             ' Catch shows the fatal error box.
             Dim flagFile As String = System.IO.Path.GetTempPath & "push2run.txt"
@@ -246,13 +246,13 @@ Partial Public NotInheritable Class MainWindow2
             ' Each blocked branch below sets _isExitRequested, calls ShutdownApp and then Returns.
             ' Shutdown does not stop this constructor, so without the Return the instance check
             ' and ReportToServer would still run.
-            If AppState.bpt = True OrElse AppState.bpu = True Then
+            If AppState.IsUacEnabled = True OrElse AppState.StartsWithWindows = True Then
 
                 If _isRunAsService = True Then
 
                     If _isStartWithWindows = True Then
 
-                        If AppState.bpw = False Then
+                        If AppState.IsElevated = False Then
                             ForwardStringMessage("push2run run as administrator: BLOCKED")
 
                             _isExitRequested = True
@@ -262,7 +262,7 @@ Partial Public NotInheritable Class MainWindow2
 
                     Else
 
-                        If AppState.bpu = True AndAlso AppState.bpw = True Then
+                        If AppState.StartsWithWindows = True AndAlso AppState.IsElevated = True Then
                             ForwardStringMessage("push2run sandbox: BLOCKED")
 
                             _isExitRequested = True
@@ -276,7 +276,7 @@ Partial Public NotInheritable Class MainWindow2
 
                     If _isStartWithWindows = True Then
 
-                        If AppState.bpw = True Then
+                        If AppState.IsElevated = True Then
 
                             'ENSURE DYNAMIC PUSH2RUN ON IS STILL ENABLED
                             If _isRunAsAdmin = False Then
@@ -296,7 +296,7 @@ Partial Public NotInheritable Class MainWindow2
 
                     Else
 
-                        If AppState.bpw = True Then
+                        If AppState.IsElevated = True Then
                             ForwardStringMessage("push2run sandbox: BLOCKED")
 
                             _isExitRequested = True
@@ -351,10 +351,10 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub InitializeModules()
-        AppState.bsy()
-        AppState.bsz()
-        AppState.btb()
-        AppState.btc()
+        AppState.CheckElevated()
+        AppState.CheckSandbox()
+        AppState.CheckUac()
+        AppState.CheckStartsWithWindows()
     End Sub
 
     Private Sub ShutdownApp()
@@ -370,10 +370,10 @@ Partial Public NotInheritable Class MainWindow2
         Try
             RefreshDropboxWatcher()
         Catch ex As Exception
-            ' An empty btq call follows each logged error, matching the other handlers.
-            AppState.btq("ERROR: " & ex.Message.ToString())
+            ' An empty WriteLog call follows each logged error, matching the other handlers.
+            AppState.WriteLog("ERROR: " & ex.Message.ToString())
 
-            AppState.btq(String.Empty)
+            AppState.WriteLog(String.Empty)
         End Try
 
     End Sub
@@ -384,16 +384,16 @@ Partial Public NotInheritable Class MainWindow2
 
     Private Sub RefreshQueue()
         _logLines.Clear()
-        AppState.bpg = False
+        AppState.IsStartupDone = False
         RunStartup()
-        ' This waits at most 5 seconds, checking every 50 ms (about 100 passes), and calls bsj
-        ' between sleeps. Thread.Sleep blocks the calling thread. If bpg never turns True, the
-        ' method returns at the deadline with no error. bpg is cleared before RunStartup so a True
+        ' This waits at most 5 seconds, checking every 50 ms (about 100 passes), and calls DoEvents
+        ' between sleeps. Thread.Sleep blocks the calling thread. If IsStartupDone never turns True, the
+        ' method returns at the deadline with no error. IsStartupDone is cleared before RunStartup so a True
         ' left from an earlier run cannot end the wait early.
         Dim deadline As Date = Now().AddSeconds(5)
-        Do While AppState.bpg = False AndAlso Now() < deadline
+        Do While AppState.IsStartupDone = False AndAlso Now() < deadline
             Thread.Sleep(50)
-            AppState.bsj()
+            AppState.DoEvents()
         Loop
     End Sub
 
@@ -405,7 +405,7 @@ Partial Public NotInheritable Class MainWindow2
         Dim deadline As Date = Now().AddSeconds(5)
         Do While _isMqttDone = False AndAlso Now() < deadline
             Thread.Sleep(50)
-            AppState.bsj()
+            AppState.DoEvents()
         Loop
     End Sub
 
@@ -427,8 +427,8 @@ Partial Public NotInheritable Class MainWindow2
 
                 Else
 
-                    If AppState.buw(AppState.bmz, "You Must Obtain Your Own Pushbullet API Key To Use This Feature.", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
-                        AppState.bnm = AppState.gl.Pushbullet
+                    If AppState.ShowMessage(AppState.MainWindow, "You Must Obtain Your Own Pushbullet API Key To Use This Feature.", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
+                        AppState.SelectedPushService = AppState.PushService.Pushbullet
                         Me.dhd()
                     End If
 
@@ -449,9 +449,9 @@ Partial Public NotInheritable Class MainWindow2
 
             End If
         Catch ex As Exception
-            AppState.btq("ERROR: " & ex.Message.ToString())
+            AppState.WriteLog("ERROR: " & ex.Message.ToString())
 
-            AppState.btq(String.Empty)
+            AppState.WriteLog(String.Empty)
         End Try
     End Sub
 
@@ -460,39 +460,39 @@ Partial Public NotInheritable Class MainWindow2
 
             If My.Settings.UsePushover = True Then
 
-                If AppState.brb() = True Then
+                If AppState.HasPushoverAppKey() = True Then
 
-                    If AppState.brd() = True Then
-                        ' On the normal path, _isPushoverReady is True only while dgn and brj run.
+                    If AppState.HasPushoverUserKey() = True Then
+                        ' On the normal path, _isPushoverReady is True only while dgn and ReportPushoverReady run.
                         _isPushoverReady = True
                         dgn()
-                        AppState.brj()
+                        AppState.ReportPushoverReady()
                         _isPushoverReady = False
 
-                    ElseIf AppState.buw(AppState.bmz, "ENTER PUSHOVER USER AND APP KEY PARAMETERS", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
+                    ElseIf AppState.ShowMessage(AppState.MainWindow, "ENTER PUSHOVER USER AND APP KEY PARAMETERS", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
 
-                        AppState.bnm = AppState.gl.Pushover
+                        AppState.SelectedPushService = AppState.PushService.Pushover
                         Me.dhd()
 
                     End If
 
-                ElseIf AppState.buw(AppState.bmz, "You Must Obtain Your Own Pushover App Key To Use This Feature", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
+                ElseIf AppState.ShowMessage(AppState.MainWindow, "You Must Obtain Your Own Pushover App Key To Use This Feature", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
 
-                    AppState.bnm = AppState.gl.Pushover
+                    AppState.SelectedPushService = AppState.PushService.Pushover
                     Me.dhd()
 
                 End If
 
                 ' This registration runs whenever UsePushover is True, whatever the key checks or
                 ' dialog answers were.
-                AppState.brk(AddressOf dgo)
+                AppState.SetPushoverHandler(AddressOf dgo)
 
             End If
 
         Catch ex As Exception
-            AppState.btq("ERROR: " & ex.Message.ToString())
+            AppState.WriteLog("ERROR: " & ex.Message.ToString())
 
-            AppState.btq(String.Empty)
+            AppState.WriteLog(String.Empty)
         End Try
 
     End Sub
@@ -514,7 +514,7 @@ Partial Public NotInheritable Class MainWindow2
 
     Private Sub OnTimerTick(sender As System.Object, e As System.EventArgs) Handles _tickTimer.Tick
         SyncHostsFiles()
-        AppState.bsf(Me, True)
+        AppState.RefreshStatusBar(Me, True)
         ' The interval is recomputed on every tick so each tick is scheduled from the current
         ' time. For example, a return of 86,340,000 gives 86,400,000 ms, which still fits the
         ' Integer Interval.
