@@ -13,19 +13,19 @@ Partial Public NotInheritable Class MainWindow2
 
 #Region "Start"
 
-    Private Sub dlm()
+    Private Sub CreateFolders()
         IO.Directory.CreateDirectory(AppState.SoundsFolder)
-        IO.Directory.CreateDirectory(_appDataPath)
+        IO.Directory.CreateDirectory(_tempFolder)
     End Sub
 
-    Private Sub dkh()
+    Private Sub CreateCardFile()
         If Not IO.File.Exists(AppState.CardFile) Then AppState.SaveCards(New List(Of Push2Run.MyTable1Class))
     End Sub
 
     ''' <summary>
     ''' The start is settled: the window comes back on screen with the cards listed.
     ''' </summary>
-    Private Sub ReportToServer()
+    Private Sub FinishStartup()
         Me.Left = SystemParameters.WorkArea.Left + (SystemParameters.WorkArea.Width - Me.Width) / 2
         Me.Top = SystemParameters.WorkArea.Top + (SystemParameters.WorkArea.Height - Me.Height) / 2
         LoadCommandList(AppState.CurrentView.FilterText)
@@ -57,7 +57,7 @@ Partial Public NotInheritable Class MainWindow2
 
     Private Function OnWindowMessage(hWnd As IntPtr, message As Integer, wParam As IntPtr, lParam As IntPtr, ByRef handled As Boolean) As IntPtr
         If message = WM_COPYDATA Then
-            dgo(DirectCast(Runtime.InteropServices.Marshal.PtrToStructure(lParam, GetType(CopyData)), CopyData).Text)
+            ShowForwardedMessage(DirectCast(Runtime.InteropServices.Marshal.PtrToStructure(lParam, GetType(CopyData)), CopyData).Text)
             handled = True
         End If
         Return IntPtr.Zero
@@ -66,7 +66,7 @@ Partial Public NotInheritable Class MainWindow2
     ''' <summary>
     ''' Shows a text handed on by another copy, or a Pushover message, in the status bar.
     ''' </summary>
-    Private Sub dgo(text As String)
+    Private Sub ShowForwardedMessage(text As String)
         StatusLabel.Content = text
         Me.Activate()
     End Sub
@@ -87,8 +87,8 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub RecordUndoStep(kind As ActionKind)
-        _clientSlots(_currentIndex) = New ClientSlot With {.Command = kind, .Index = ItemList.SelectedIndex, .Items = AppState.LoadCards().ToArray()}
-        _currentIndex = (_currentIndex + 1) Mod _slotCapacity
+        _undoSteps(_undoIndex) = New UndoStep With {.Command = kind, .Index = ItemList.SelectedIndex, .Items = AppState.LoadCards().ToArray()}
+        _undoIndex = (_undoIndex + 1) Mod _undoCapacity
     End Sub
 
     ''' <summary>
@@ -121,7 +121,7 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub ToggleToolWindow()
-        DrawingCanvas.Visibility = If(MenuItem21.IsChecked, Visibility.Visible, Visibility.Collapsed)
+        DrawingCanvas.Visibility = If(ToolWindowMenuItem.IsChecked, Visibility.Visible, Visibility.Collapsed)
     End Sub
 
 #End Region
@@ -135,8 +135,8 @@ Partial Public NotInheritable Class MainWindow2
     ''' <summary>
     ''' Keeps a copy of the card file in the temp folder.
     ''' </summary>
-    Private Sub SyncHostsFiles()
-        IO.File.Copy(AppState.CardFile, IO.Path.Combine(_appDataPath, IO.Path.GetFileName(AppState.CardFile)), True)
+    Private Sub BackUpCardFile()
+        IO.File.Copy(AppState.CardFile, IO.Path.Combine(_tempFolder, IO.Path.GetFileName(AppState.CardFile)), True)
     End Sub
 
 #End Region
@@ -146,7 +146,7 @@ Partial Public NotInheritable Class MainWindow2
     ''' <summary>
     ''' Asks for the keys of the page AppState.SelectedPushService names and saves them, protected.
     ''' </summary>
-    Private Sub dhd()
+    Private Sub AskForPushKeys()
         If AppState.SelectedPushService = AppState.PushService.Pushbullet Then
             My.Settings.PushBulletAPI = Integrations.PasswordCodec.Encode(InputBox("Pushbullet API key:", "Pushbullet"))
             My.Settings.PushBulletTitleFilter = InputBox("Pushbullet title filter:", "Pushbullet", My.Settings.PushBulletTitleFilter)
@@ -157,11 +157,11 @@ Partial Public NotInheritable Class MainWindow2
         My.Settings.Save()
     End Sub
 
-    Private Sub dgl()
+    Private Sub WatchPushbullet()
         AppState.WriteLog("Pushbullet: watching pushes titled " & My.Settings.PushBulletTitleFilter)
     End Sub
 
-    Private Sub dgn()
+    Private Sub OpenPushover()
         AppState.WriteLog("Pushover: opening for device " & AppState.UniqueId)
     End Sub
 

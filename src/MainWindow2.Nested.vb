@@ -60,7 +60,7 @@ Partial Public Class MainWindow2
         Public Second As String
     End Structure
 
-    Public Structure ClientSlot
+    Public Structure UndoStep
         Public Command As ActionKind
         Public Index As Integer
         Friend Items() As Push2Run.MyTable1Class

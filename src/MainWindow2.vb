@@ -55,18 +55,18 @@ Partial Public NotInheritable Class MainWindow2
     Private _isRunAsAdmin As Boolean = False 'SHOW PUSH2RUN AS ADMINISTRATOR
     Private _isStartWithWindows As Boolean = False 'SHOW PUSH2RUN ON TOP
     Private _serverStateStore As ServerStateStore
-    Private _clientStateStore As New AboutWindow
+    Private _aboutWindow As New AboutWindow
 
     Private _isSlotsBusy As Boolean
     Private _refreshMode As Integer = 0
-    Private _currentIndex As Integer = 0
-    Private _slotCapacity As Integer = 100
+    Private _undoIndex As Integer = 0
+    Private _undoCapacity As Integer = 100
     ''' <summary>
-    ''' A VB array bound is the upper index, so this holds 101 slots, 0 through 100. _slotCapacity
+    ''' A VB array bound is the upper index, so this holds 101 slots, 0 through 100. _undoCapacity
     ''' is declared above, so it is already 100 when this initializer runs.
     ''' </summary>
-    Private _clientSlots(_slotCapacity) As ClientSlot
-    Private _appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run\temp"
+    Private _undoSteps(_undoCapacity) As UndoStep
+    Private _tempFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run\temp"
     Private _isExitRequested As Boolean = False
 
     Private WithEvents _refreshTimer As New System.Windows.Forms.Timer
@@ -155,13 +155,13 @@ Partial Public NotInheritable Class MainWindow2
 
             Dim programFolder As String = My.Application.Info.DirectoryPath
 
-            ' This is the same folder that _appDataPath extends with \temp.
+            ' This is the same folder that _tempFolder extends with \temp.
             AppState.DataFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run"
             AppState.SoundsFolder = AppState.DataFolder & "\Assets\Sounds"
 
-            dlm()
+            CreateFolders()
             InitializeModules()
-            dkh()
+            CreateCardFile()
 
             ConfigFiles.cfu()
 
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class MainWindow2
 
             ' Each blocked branch below sets _isExitRequested, calls ShutdownApp and then Returns.
             ' Shutdown does not stop this constructor, so without the Return the instance check
-            ' and ReportToServer would still run.
+            ' and FinishStartup would still run.
             If AppState.IsUacEnabled = True OrElse AppState.StartsWithWindows = True Then
 
                 If _isRunAsService = True Then
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class MainWindow2
 
             End If
 
-            ReportToServer()
+            FinishStartup()
 
         Catch ex As Exception
 
@@ -422,19 +422,19 @@ Partial Public NotInheritable Class MainWindow2
 
                     If My.Settings.PushBulletTitleFilter > String.Empty Then
 
-                        dgl()
+                        WatchPushbullet()
                     End If
 
                 Else
 
                     If AppState.ShowMessage(AppState.MainWindow, "You Must Obtain Your Own Pushbullet API Key To Use This Feature.", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
                         AppState.SelectedPushService = AppState.PushService.Pushbullet
-                        Me.dhd()
+                        Me.AskForPushKeys()
                     End If
 
                 End If
 
-                ' The key and filter are checked again here because dhd may have just changed
+                ' The key and filter are checked again here because AskForPushKeys may have just changed
                 ' them. The 3000 ms timer starts only when both are now set.
                 If Integrations.PasswordCodec.cfm(My.Settings.PushBulletAPI) > String.Empty AndAlso My.Settings.PushBulletTitleFilter > String.Empty Then
 
@@ -463,29 +463,29 @@ Partial Public NotInheritable Class MainWindow2
                 If AppState.HasPushoverAppKey() = True Then
 
                     If AppState.HasPushoverUserKey() = True Then
-                        ' On the normal path, _isPushoverReady is True only while dgn and ReportPushoverReady run.
+                        ' On the normal path, _isPushoverReady is True only while OpenPushover and ReportPushoverReady run.
                         _isPushoverReady = True
-                        dgn()
+                        OpenPushover()
                         AppState.ReportPushoverReady()
                         _isPushoverReady = False
 
                     ElseIf AppState.ShowMessage(AppState.MainWindow, "ENTER PUSHOVER USER AND APP KEY PARAMETERS", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
 
                         AppState.SelectedPushService = AppState.PushService.Pushover
-                        Me.dhd()
+                        Me.AskForPushKeys()
 
                     End If
 
                 ElseIf AppState.ShowMessage(AppState.MainWindow, "You Must Obtain Your Own Pushover App Key To Use This Feature", "PUSH2RUN", MessageBoxButton.YesNo, MessageBoxImage.Information, MessageBoxResult.None, MessageBoxOptions.None) = MessageBoxResult.Yes Then
 
                     AppState.SelectedPushService = AppState.PushService.Pushover
-                    Me.dhd()
+                    Me.AskForPushKeys()
 
                 End If
 
                 ' This registration runs whenever UsePushover is True, whatever the key checks or
                 ' dialog answers were.
-                AppState.SetPushoverHandler(AddressOf dgo)
+                AppState.SetPushoverHandler(AddressOf ShowForwardedMessage)
 
             End If
 
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class MainWindow2
     End Sub
 
     Private Sub OnTimerTick(sender As System.Object, e As System.EventArgs) Handles _tickTimer.Tick
-        SyncHostsFiles()
+        BackUpCardFile()
         AppState.RefreshStatusBar(Me, True)
         ' The interval is recomputed on every tick so each tick is scheduled from the current
         ' time. For example, a return of 86,340,000 gives 86,400,000 ms, which still fits the

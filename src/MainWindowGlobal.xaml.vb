@@ -79,7 +79,7 @@ Partial Public NotInheritable Class MainWindow2
             e.Handled = True
             If droppedText = "" Then Return
 
-            MenuItem21.IsChecked = True
+            ToolWindowMenuItem.IsChecked = True
             ToggleToolWindow()
 
             Dim textDropPoint As Point = e.GetPosition(Me)
