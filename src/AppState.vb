@@ -227,11 +227,11 @@ Friend Module AppState
 #Region "Pushover"
 
     Friend Function HasPushoverAppKey() As Boolean
-        Return Integrations.PasswordCodec.cfm(My.Settings.PushoverAppKey) <> String.Empty
+        Return Integrations.PasswordCodec.Decode(My.Settings.PushoverAppKey) <> String.Empty
     End Function
 
     Friend Function HasPushoverUserKey() As Boolean
-        Return Integrations.PasswordCodec.cfm(My.Settings.PushoverUserKey) <> String.Empty
+        Return Integrations.PasswordCodec.Decode(My.Settings.PushoverUserKey) <> String.Empty
     End Function
 
     ''' <summary>

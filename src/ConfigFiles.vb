@@ -3,7 +3,7 @@ Friend Module ConfigFiles
     ''' <summary>
     ''' Gives this installation its unique id the first time, and saves it.
     ''' </summary>
-    Friend Sub cfu()
+    Friend Sub EnsureUniqueId()
         If My.Settings.MyUniqueID <> String.Empty Then Return
         My.Settings.MyUniqueID = Guid.NewGuid().ToString()
         My.Settings.Save()

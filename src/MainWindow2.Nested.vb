@@ -51,7 +51,7 @@ Partial Public Class MainWindow2
     Public Delegate Sub StringHandler(text As String)
 
     Private Structure ClientInfo
-        Public Kind As kz
+        Public Kind As ClientKind
         Public Name As String
     End Structure
 

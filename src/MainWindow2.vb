@@ -163,7 +163,7 @@ Partial Public NotInheritable Class MainWindow2
             InitializeModules()
             CreateCardFile()
 
-            ConfigFiles.cfu()
+            ConfigFiles.EnsureUniqueId()
 
             AppState.UniqueId = My.Settings.MyUniqueID
 
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class MainWindow2
                 ' In VB, a string compared with > String.Empty is True for any non-empty value,
                 ' and Nothing compares as empty. So this test means the decoded key is neither
                 ' Nothing nor "".
-                If Integrations.PasswordCodec.cfm(My.Settings.PushBulletAPI) > String.Empty Then
+                If Integrations.PasswordCodec.Decode(My.Settings.PushBulletAPI) > String.Empty Then
 
                     If My.Settings.PushBulletTitleFilter > String.Empty Then
 
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class MainWindow2
 
                 ' The key and filter are checked again here because AskForPushKeys may have just changed
                 ' them. The 3000 ms timer starts only when both are now set.
-                If Integrations.PasswordCodec.cfm(My.Settings.PushBulletAPI) > String.Empty AndAlso My.Settings.PushBulletTitleFilter > String.Empty Then
+                If Integrations.PasswordCodec.Decode(My.Settings.PushBulletAPI) > String.Empty AndAlso My.Settings.PushBulletTitleFilter > String.Empty Then
 
                     With _keepAliveTimer
                         'CHECK IF NEW PUSHES REQUIRE OPENING EVERY X SECONDS

@@ -13,7 +13,7 @@ End Class
 ''' <summary>
 ''' The kind of a connected client.
 ''' </summary>
-Friend Enum kz
+Friend Enum ClientKind
     None
 End Enum
 

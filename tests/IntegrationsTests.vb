@@ -5,13 +5,13 @@ Public Class IntegrationsTests
         Dim encoded = Integrations.PasswordCodec.Encode("app-key-42")
 
         Assert.NotEqual("app-key-42", encoded)
-        Assert.Equal("app-key-42", Integrations.PasswordCodec.cfm(encoded))
+        Assert.Equal("app-key-42", Integrations.PasswordCodec.Decode(encoded))
     End Sub
 
     <Fact>
     Public Sub PasswordCodecKeepsAnEmptyValueEmpty()
-        Assert.Equal(String.Empty, Integrations.PasswordCodec.cfm(String.Empty))
-        Assert.Equal(String.Empty, Integrations.PasswordCodec.cfm(Nothing))
+        Assert.Equal(String.Empty, Integrations.PasswordCodec.Decode(String.Empty))
+        Assert.Equal(String.Empty, Integrations.PasswordCodec.Decode(Nothing))
         Assert.Equal(String.Empty, Integrations.PasswordCodec.Encode(String.Empty))
     End Sub
 

@@ -8,14 +8,14 @@ Namespace Integrations
         ''' <summary>
         ''' Base64 → DPAPI (current user) → text. An empty value stays empty.
         ''' </summary>
-        Friend Function cfm(encoded As String) As String
+        Friend Function Decode(encoded As String) As String
             If String.IsNullOrEmpty(encoded) Then Return String.Empty
             Dim clear As Byte() = Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(encoded), Nothing, Security.Cryptography.DataProtectionScope.CurrentUser)
             Return System.Text.Encoding.UTF8.GetString(clear)
         End Function
 
         ''' <summary>
-        ''' The reverse of cfm: text → DPAPI (current user) → Base64. An empty value stays empty.
+        ''' The reverse of Decode: text → DPAPI (current user) → Base64. An empty value stays empty.
         ''' </summary>
         Friend Function Encode(text As String) As String
             If String.IsNullOrEmpty(text) Then Return String.Empty
