@@ -7,6 +7,10 @@ Imports System.Windows.Interop
 Imports System.IO
 
 Partial Class LoginWindow2
+#Region "Declarations"
+
+#End Region
+
     Private Sub Login_SourceInitialized(sender As Object, e As EventArgs) Handles Me.SourceInitialized
         Dim args As Object() = New Object(2) {}
         args(0) = Me
