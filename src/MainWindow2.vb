@@ -153,8 +153,6 @@ Partial Public NotInheritable Class MainWindow2
             Me.Top = -5000
             Me.Left = -5000
 
-            Dim programFolder As String = My.Application.Info.DirectoryPath
-
             ' This is the same folder that _tempFolder extends with \temp.
             AppState.DataFolder = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Push2Run"
             AppState.SoundsFolder = AppState.DataFolder & "\Assets\Sounds"
@@ -339,7 +337,6 @@ Partial Public NotInheritable Class MainWindow2
 
             Dim buildVersion As Version = System.Reflection.Assembly.GetExecutingAssembly.GetName.Version
             Dim buildText As String = "build: " & buildVersion.Major & "." & buildVersion.Minor & "." & buildVersion.Build & "." & buildVersion.Revision
-            buildVersion = Nothing
 
             If ex.Message <> "Invalid online version Attribute" Then
                 MsgBox("FATAL ERROR!  push2run will close." & vbNewLine & buildText & vbNewLine & vbNewLine & ex.ToString)
@@ -371,7 +368,7 @@ Partial Public NotInheritable Class MainWindow2
             RefreshDropboxWatcher()
         Catch ex As Exception
             ' An empty WriteLog call follows each logged error, matching the other handlers.
-            AppState.WriteLog("ERROR: " & ex.Message.ToString())
+            AppState.WriteLog("ERROR: " & ex.Message)
 
             AppState.WriteLog(String.Empty)
         End Try
@@ -449,7 +446,7 @@ Partial Public NotInheritable Class MainWindow2
 
             End If
         Catch ex As Exception
-            AppState.WriteLog("ERROR: " & ex.Message.ToString())
+            AppState.WriteLog("ERROR: " & ex.Message)
 
             AppState.WriteLog(String.Empty)
         End Try
@@ -490,7 +487,7 @@ Partial Public NotInheritable Class MainWindow2
             End If
 
         Catch ex As Exception
-            AppState.WriteLog("ERROR: " & ex.Message.ToString())
+            AppState.WriteLog("ERROR: " & ex.Message)
 
             AppState.WriteLog(String.Empty)
         End Try

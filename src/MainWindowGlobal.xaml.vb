@@ -66,7 +66,6 @@ Partial Public NotInheritable Class MainWindow2
                 End If
             Next
 
-            hitResult = Nothing
             HandleItemDrop(True, String.Empty, targetId, e)
             Return
         End If

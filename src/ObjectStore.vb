@@ -95,8 +95,7 @@ Public NotInheritable Class ObjectStore(Of T As Class)
     Dim value As T = Nothing
     Using fs As FileStream = OpenFileStream(iStorage, filename)
       Dim formatter = New BinaryFormatter()
-      Dim o = TryCast(formatter.Deserialize(fs), T)
-      If Not o Is Nothing Then value = o
+      value = TryCast(formatter.Deserialize(fs), T)
     End Using
     Return value
   End Function
@@ -108,8 +107,7 @@ Public NotInheritable Class ObjectStore(Of T As Class)
     Dim value As T = Nothing
     Using reader As TextReader = OpenTextReader(iStorage, filename)
       Dim serializer = CreateXmlSerializer(types)
-      Dim o = TryCast(serializer.Deserialize(reader), T)
-      If Not o Is Nothing Then value = o
+      value = TryCast(serializer.Deserialize(reader), T)
     End Using
     Return value
   End Function
@@ -131,13 +129,13 @@ Public NotInheritable Class ObjectStore(Of T As Class)
   ''' 打开TextWriter
   ''' </summary>
   Private Shared Function OpenTextWriter(iStorage As IsolatedStorageFile, filename As String) As TextWriter
-    Dim reader As TextWriter = Nothing
+    Dim writer As TextWriter = Nothing
     If iStorage Is Nothing Then
-      reader = New StreamWriter(filename)
+      writer = New StreamWriter(filename)
     Else
-      reader = New StreamWriter(New IsolatedStorageFileStream(filename, FileMode.Create, iStorage))
+      writer = New StreamWriter(New IsolatedStorageFileStream(filename, FileMode.Create, iStorage))
     End If
-    Return reader
+    Return writer
   End Function
 
   ''' <summary>

@@ -26,11 +26,7 @@ Public NotInheritable Class AboutWindow
 
       Title = StringTable.GetString(-1023274927)
 
-    Dim lTitle = Title
-      Dim lHandle = FeatureFlags.GetWindowHandle(Nothing, lTitle)
-      Title = lTitle
-
-      AppState.SetAlwaysOnTop(lHandle, My.Settings.AlwaysOnTop)
+      AppState.SetAlwaysOnTop(FeatureFlags.GetWindowHandle(Nothing, Title), My.Settings.AlwaysOnTop)
 
       Dim lNewLog = AppState.ReleaseNotes
 
