@@ -12,7 +12,7 @@ Friend Module AppState
     Friend IsElevated As Boolean
     Friend IsInSandbox As Boolean
     Friend IsUacEnabled As Boolean
-    Friend StartsWithWindows As Boolean
+    Friend IsInRunKey As Boolean
     Friend IsStartupDone As Boolean
     Friend giris As Boolean
     Friend kullanıcı As String = String.Empty
@@ -61,10 +61,10 @@ Friend Module AppState
         IsUacEnabled = CInt(Microsoft.Win32.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Policies\System", "EnableLUA", 0)) <> 0
     End Sub
 
-    Friend Sub CheckStartsWithWindows()
+    Friend Sub CheckRunKey()
         Dim programFile As String = Process.GetCurrentProcess().MainModule.FileName
         Using run = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
-            StartsWithWindows = run IsNot Nothing AndAlso run.GetValueNames().Any(Function(name) InStr(CStr(run.GetValue(name)), programFile, CompareMethod.Text) > 0)
+            IsInRunKey = run IsNot Nothing AndAlso run.GetValueNames().Any(Function(name) InStr(CStr(run.GetValue(name)), programFile, CompareMethod.Text) > 0)
         End Using
     End Sub
 

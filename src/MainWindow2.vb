@@ -158,7 +158,7 @@ Partial Public NotInheritable Class MainWindow2
             AppState.SoundsFolder = AppState.DataFolder & "\Assets\Sounds"
 
             CreateFolders()
-            InitializeModules()
+            CheckEnvironment()
             CreateCardFile()
 
             ConfigFiles.EnsureUniqueId()
@@ -244,7 +244,7 @@ Partial Public NotInheritable Class MainWindow2
             ' Each blocked branch below sets _isExitRequested, calls ShutdownApp and then Returns.
             ' Shutdown does not stop this constructor, so without the Return the instance check
             ' and FinishStartup would still run.
-            If AppState.IsUacEnabled = True OrElse AppState.StartsWithWindows = True Then
+            If AppState.IsUacEnabled = True OrElse AppState.IsInRunKey = True Then
 
                 If _isRunAsService = True Then
 
@@ -260,7 +260,7 @@ Partial Public NotInheritable Class MainWindow2
 
                     Else
 
-                        If AppState.StartsWithWindows = True AndAlso AppState.IsElevated = True Then
+                        If AppState.IsInRunKey = True AndAlso AppState.IsElevated = True Then
                             ForwardStringMessage("push2run sandbox: BLOCKED")
 
                             _isExitRequested = True
@@ -347,11 +347,11 @@ Partial Public NotInheritable Class MainWindow2
 
     End Sub
 
-    Private Sub InitializeModules()
+    Private Sub CheckEnvironment()
         AppState.CheckElevated()
         AppState.CheckSandbox()
         AppState.CheckUac()
-        AppState.CheckStartsWithWindows()
+        AppState.CheckRunKey()
     End Sub
 
     Private Sub ShutdownApp()
