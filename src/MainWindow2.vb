@@ -127,7 +127,6 @@ Partial Public NotInheritable Class MainWindow2
     Private _findMenuItem As MenuItem
     Private _filterMenuItem As MenuItem
     Private _backgroundRectangle As System.Windows.Shapes.Rectangle
-    Private _isBusy As Boolean
 
 #End Region
 
